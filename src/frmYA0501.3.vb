@@ -418,7 +418,7 @@ Partial Public Class frmYA0501
         ' the list and the receipt, and 2 or more gives the receipt only. For example, 11 Mod 10 =
         ' 1 runs both.
         If 2 > gintPrintMode Mod 10 Then
-            Dim rptURTZ As New rptURTZ
+            Dim rptURTZ As New rptURTZT2
 
             rptURTZ.DataSource = gdtbPrint
 
@@ -741,7 +741,7 @@ Partial Public Class frmYA0501
         CntFP.mcntFPintPbar(1) = 30
         CntFP.cntsubFP_Disp(6)
         If chkPrint.Checked Then
-            Dim rptURTZ As New rptURTZ
+            Dim rptURTZ As New rptURTZT2
             rptURTZ.DataSource = gdtbPrint
 
             rptURTZ.Document.Printer.Landscape = True

@@ -1,0 +1,93 @@
+Imports System.Threading
+
+''' <summary>
+''' Test harness: one UI thread with a message loop; keys are pressed as real X key events
+''' (xdotool) into the active window, and modal dialogs are answered the same way.
+''' </summary>
+Public Module Ui
+    Private mHost As Control
+
+    Private Sub Start()
+        If mHost IsNot Nothing Then Return
+        Dim ready As New ManualResetEvent(False)
+        Dim th As New Thread(Sub()
+                                 mHost = New Control
+                                 mHost.CreateControl()
+                                 Dim h = mHost.Handle
+                                 ready.Set()
+                                 Application.Run()
+                             End Sub)
+        th.IsBackground = True
+        th.SetApartmentState(ApartmentState.STA)
+        th.Start()
+        ready.WaitOne()
+    End Sub
+
+    Public Sub Run(ByVal act As Action)
+        Start()
+        mHost.Invoke(act)
+    End Sub
+
+    Public Function Eval(Of T)(ByVal fnc As Func(Of T)) As T
+        Dim result As T
+        Run(Sub() result = fnc())
+        Return result
+    End Function
+
+    ''' <summary>Runs the action on the UI thread without waiting (it may open a modal dialog).</summary>
+    Public Sub Post(ByVal act As Action)
+        Start()
+        mHost.BeginInvoke(act)
+    End Sub
+
+    Public Sub WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal what As String = "condition", Optional ByVal seconds As Integer = 20)
+        Dim limit As Date = Now.AddSeconds(seconds)
+        Do
+            If Eval(cond) Then Return
+            Thread.Sleep(100)
+        Loop While Now < limit
+        Throw New TimeoutException("timed out waiting for " & what)
+    End Sub
+
+    Public Function ActiveForm() As Form
+        Return Eval(Function() Form.ActiveForm)
+    End Function
+
+    ''' <summary>Waits until a form of type T is the active window.</summary>
+    Public Function WaitForm(Of T As Form)() As T
+        WaitFor(Function() TypeOf Form.ActiveForm Is T AndAlso Form.ActiveForm.Visible, GetType(T).Name)
+        Thread.Sleep(300)
+        Return CType(ActiveForm(), T)
+    End Function
+
+    Private Sub Xdo(ByVal args As String)
+        Dim wid As IntPtr = Eval(Function() Form.ActiveForm.Handle)
+        Dim psi As New Diagnostics.ProcessStartInfo("bash", "-c ""xdotool windowfocus --sync " & wid.ToString & " && xdotool " & args & """")
+        psi.UseShellExecute = False
+        Diagnostics.Process.Start(psi).WaitForExit()
+        Thread.Sleep(250)
+        Run(Sub() Application.DoEvents())
+    End Sub
+
+    ''' <summary>Presses keys (xdotool names: Return, Home, F12, shift+F5 ...) in the active window.</summary>
+    Public Sub Press(ParamArray keys() As String)
+        Xdo("key --delay 80 " & String.Join(" ", keys))
+    End Sub
+
+    ''' <summary>Types text (ASCII) into the focused control of the active window.</summary>
+    Public Sub Type(ByVal text As String)
+        Xdo("type --delay 60 '" & text & "'")
+    End Sub
+
+    ''' <summary>Waits for a message box, returns its text and answers it with the key.</summary>
+    Public Function AnswerMessage(Optional ByVal key As String = "Return") As String
+        WaitFor(Function() Form.ActiveForm IsNot Nothing AndAlso Form.ActiveForm.GetType.Name = "MessageBoxForm", "message box")
+        Thread.Sleep(300)
+        Dim text As String = Eval(Function() CStr(Form.ActiveForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Form.ActiveForm)))
+        Dim box As Form = ActiveForm()
+        Press(key)
+        WaitFor(Function() Form.ActiveForm IsNot box, "message box to close")
+        Return text
+    End Function
+
+End Module
