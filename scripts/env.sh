@@ -14,7 +14,8 @@ if ! mysqladmin -uroot status >/dev/null 2>&1; then
   for i in $(seq 60); do mysqladmin -uroot status >/dev/null 2>&1 && break; sleep 1; done
 fi
 if [ -n "${YA0501_RELOAD:-}" ] || ! mysql -uroot -e "use ya0501" 2>/dev/null; then
-  for f in users schema seed; do mysql -uroot < "$top/db/$f.sql"; done
+  mysql -uroot < "$top/db/users.sql"
+  for f in schema seed; do mysql -uroot ya0501 < "$top/db/$f.sql"; done
 fi
 if ! lpstat -p PDF >/dev/null 2>&1; then
   pgrep -x cupsd >/dev/null || cupsd

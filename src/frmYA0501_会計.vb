@@ -128,6 +128,8 @@ Public Class frmYA0501_会計
     End Sub
 
     Private Sub sub確定()
+        '入力中の欄を先に取込む(他の欄は離れた時に取込済み)
+        If TypeOf ActiveControl Is TextBox AndAlso Not fnc反映(ActiveControl) Then Exit Sub
         If Not (fnc値引反映() AndAlso fnc支払区分反映() AndAlso fnc預り反映()) Then Exit Sub
         If mint支払区分 = 0 AndAlso mdec預り < mdec合計 Then
             MessageBox.Show("預り金額が伝票合計より少ないです。", "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

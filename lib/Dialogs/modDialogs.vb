@@ -31,17 +31,24 @@ Friend Module modDialogs
 
     ''' <summary>表を一覧に出し、列見出しを付ける（見出し "" の列は隠す）。最終列は幅いっぱい。</summary>
     Friend Sub subSetGrid(ByVal dgv As DataGridView, ByVal dtb As DataTable, ByVal ParamArray strHead() As String)
-        dgv.DataSource = dtb
-        For i As Integer = 0 To dgv.Columns.Count - 1
-            With dgv.Columns(i)
+        dgv.Rows.Clear()
+        dgv.Columns.Clear()
+        For i As Integer = 0 To dtb.Columns.Count - 1
+            Dim col As New DataGridViewTextBoxColumn
+            With col
                 .HeaderText = strHead(i)
                 .Visible = (strHead(i) <> "")
+                .ValueType = dtb.Columns(i).DataType
                 .SortMode = DataGridViewColumnSortMode.NotSortable
-                .AutoSizeMode = If(i = dgv.Columns.Count - 1, DataGridViewAutoSizeColumnMode.Fill, DataGridViewAutoSizeColumnMode.AllCells)
-                If dtb.Columns(i).DataType IsNot GetType(String) Then .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+                .AutoSizeMode = If(i = dtb.Columns.Count - 1, DataGridViewAutoSizeColumnMode.Fill, DataGridViewAutoSizeColumnMode.AllCells)
+                If .ValueType IsNot GetType(String) Then .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             End With
+            dgv.Columns.Add(col)
         Next
-        If dgv.Rows.Count > 0 Then dgv.CurrentCell = dgv.Rows(0).Cells(dgv.Columns.GetFirstColumn(DataGridViewElementStates.Visible).Index)
+        For Each r As DataRow In dtb.Rows
+            dgv.Rows.Add(r.ItemArray)
+        Next
+        If dgv.Rows.Count > 0 Then dgv.CurrentCell = dgv.Rows(0).Cells(If(strHead(0) = "", 1, 0))
     End Sub
 
     Friend Sub subSetFormat(ByVal dgv As DataGridView, ByVal strFormat As String, ByVal ParamArray intCol() As Integer)

@@ -412,7 +412,7 @@ Namespace DataDynamics.ActiveReports
             Dim snap = Emit(s, mY)
             If openK >= 0 Then mSnap(openK) = snap
             mY += s.Height
-            mBody = True
+            If s.Height > 0 Then mBody = True
             If s.NewPage = NewPage.After Then mBreak = True
         End Sub
 
