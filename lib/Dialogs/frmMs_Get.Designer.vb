@@ -23,7 +23,7 @@ Namespace frmMs_Get
             Me.pnlBottom = New Panel : Me.btnOK = New Button : Me.btnCancel = New Button
             Me.SuspendLayout()
             Me.dgvList.Dock = DockStyle.Fill
-            Me.dgvList.TabIndex = 0
+            Me.dgvList.TabIndex = 2
             Me.subSetCond(Me.pnlCond1, Me.lblCond1, Me.txtFrom1, Me.txtTo1, 1)
             Me.subSetCond(Me.pnlCond2, Me.lblCond2, Me.txtFrom2, Me.txtTo2, 2)
             Me.pnlBottom.Dock = DockStyle.Bottom
@@ -57,7 +57,7 @@ Namespace frmMs_Get
             pnl.Controls.AddRange(New Control() {lbl, txtF, lblKara, txtT})
             pnl.Dock = DockStyle.Top
             pnl.Height = 32
-            pnl.TabIndex = intNo
+            pnl.TabIndex = intNo - 1
         End Sub
     End Class
 End Namespace

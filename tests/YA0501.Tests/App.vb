@@ -8,12 +8,12 @@ Public Module App
                  mForm = New frmYA0501
                  mForm.Show()
              End Sub)
-        WaitFor(Function() mForm IsNot Nothing AndAlso (TypeOf Form.ActiveForm Is frmMs_Get.frmMs_Get OrElse
-                    (Form.ActiveForm Is mForm AndAlso Val(mForm.CntHP.mcntHP_NAME(8)) > 0 AndAlso mForm.pnlKey.Enabled)), "start", 60)
+        WaitFor(Function() mForm IsNot Nothing AndAlso (TypeOf TopForm() Is frmMs_Get.frmMs_Get OrElse
+                    (TopForm() Is mForm AndAlso Val(mForm.CntHP.mcntHP_NAME(8)) > 0 AndAlso mForm.pnlKey.Enabled)), "start", 60)
         If TypeOf ActiveForm() Is frmMs_Get.frmMs_Get Then
             WaitForm(Of frmMs_Get.frmMs_Get)()
             Press("Return")                                  'the first staff (1, no password)
-            WaitFor(Function() Form.ActiveForm Is mForm AndAlso mForm.pnlKey.Enabled, "sign-in", 30)
+            WaitFor(Function() TopForm() Is mForm AndAlso mForm.pnlKey.Enabled, "sign-in", 30)
         End If
         Return mForm
     End Function

@@ -49,19 +49,28 @@ Public Module Ui
         Throw New TimeoutException("timed out waiting for " & what)
     End Sub
 
+    ' The last opened form still shown is the active window (Mono keeps no active form without a window manager).
+    Public Function TopForm() As Form
+        Dim top As Form = Nothing
+        For Each frm As Form In Application.OpenForms
+            If frm.Visible Then top = frm
+        Next
+        Return top
+    End Function
+
     Public Function ActiveForm() As Form
-        Return Eval(Function() Form.ActiveForm)
+        Return Eval(AddressOf TopForm)
     End Function
 
     ''' <summary>Waits until a form of type T is the active window.</summary>
     Public Function WaitForm(Of T As Form)() As T
-        WaitFor(Function() TypeOf Form.ActiveForm Is T AndAlso Form.ActiveForm.Visible, GetType(T).Name)
+        WaitFor(Function() TypeOf TopForm() Is T AndAlso TopForm().Visible, GetType(T).Name)
         Thread.Sleep(300)
         Return CType(ActiveForm(), T)
     End Function
 
     Private Sub Xdo(ByVal args As String)
-        Dim wid As IntPtr = Eval(Function() Form.ActiveForm.Handle)
+        Dim wid As IntPtr = Eval(Function() TopForm().Handle)
         Dim psi As New Diagnostics.ProcessStartInfo("bash", "-c ""xdotool windowfocus --sync " & wid.ToString & " && xdotool " & args & """")
         psi.UseShellExecute = False
         Diagnostics.Process.Start(psi).WaitForExit()
@@ -81,12 +90,12 @@ Public Module Ui
 
     ''' <summary>Waits for a message box, returns its text and answers it with the key.</summary>
     Public Function AnswerMessage(Optional ByVal key As String = "Return") As String
-        WaitFor(Function() Form.ActiveForm IsNot Nothing AndAlso Form.ActiveForm.GetType.Name = "MessageBoxForm", "message box")
+        WaitFor(Function() TopForm() IsNot Nothing AndAlso TopForm().GetType.Name = "MessageBoxForm", "message box")
         Thread.Sleep(300)
-        Dim text As String = Eval(Function() CStr(Form.ActiveForm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Form.ActiveForm)))
+        Dim text As String = Eval(Function() CStr(TopForm().GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(TopForm())))
         Dim box As Form = ActiveForm()
         Press(key)
-        WaitFor(Function() Form.ActiveForm IsNot box, "message box to close")
+        WaitFor(Function() TopForm() IsNot box, "message box to close")
         Return text
     End Function
 
