@@ -54,7 +54,10 @@ Friend Module modDialogs
     Friend Sub subSetFormat(ByVal dgv As DataGridView, ByVal strFormat As String, ByVal ParamArray intCol() As Integer)
         For Each i As Integer In intCol
             dgv.Columns(i).DefaultCellStyle.Format = strFormat
-            If strFormat.Contains("/") Then dgv.Columns(i).MinimumWidth = 90
+            If strFormat.Contains("/") Then
+                dgv.Columns(i).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+                dgv.Columns(i).Width = 90
+            End If
         Next
     End Sub
 

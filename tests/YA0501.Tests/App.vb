@@ -26,3 +26,37 @@ Public Module App
         Return mForm
     End Function
 End Module
+
+Public Module Slip
+    ''' <summary>F6, header (store 1, staff 1), Enter on the empty slip number: the next number is taken.</summary>
+    Public Function Begin() As Integer
+        Dim frm = App.Cleared()
+        Run(Sub()
+                frm.txtTenpo.Text = "1"
+                frm.txtTanto.Text = "1"
+                frm.txtDenp.Text = ""
+                frm.txtDenp.Focus()
+            End Sub)
+        Press("Return")
+        WaitFor(Function() frm.mrsMEISAI.MaxMRows = 1, "first grid row")
+        Return CInt(Eval(Function() frm.txtDenp.Text))
+    End Function
+
+    ''' <summary>Types a JAN and a quantity into the last ("*") row, as a clerk does.</summary>
+    Public Sub AddLine(ByVal strJAN As String, ByVal strKOSU As String)
+        Dim frm = App.Open()
+        Dim rows As Integer = Eval(Function() frm.mrsMEISAI.MaxMRows)
+        Type(strJAN)
+        Press("Return")
+        WaitFor(Function() frm.mrsMEISAI.MaxMRows = rows + 1 AndAlso frm.mrsMEISAI.ActiveCellKey = "KOSU", "line " & strJAN)
+        Type(strKOSU)
+        Press("Down", "Left")
+        WaitFor(Function() frm.mrsMEISAI.ActiveMRowIndex = rows AndAlso frm.mrsMEISAI.ActiveCellKey = "JAN", "next row")
+    End Sub
+
+    ''' <summary>F12 and Yes to the confirmation.</summary>
+    Public Function Execute() As String
+        Press("F12")
+        Return AnswerMessage("Return")
+    End Function
+End Module

@@ -46,6 +46,7 @@ Public Module Ui
             If Eval(cond) Then Return
             Thread.Sleep(100)
         Loop While Now < limit
+        Diagnostics.Process.Start("import", "-window root /tmp/ya0501-timeout.png").WaitForExit()
         Throw New TimeoutException("timed out waiting for " & what)
     End Sub
 
