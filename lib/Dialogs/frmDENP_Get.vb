@@ -29,7 +29,10 @@ Namespace frmDENP_Get
         End Sub
 
         Private Sub frmDENP_Get_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
-            If Not Me.Visible Then Exit Sub
+            If Not Me.Visible Then
+                Me.Owner = Nothing      ' 閉じたら親を外す（Mono の終了時ファイナライザ対策）
+                Exit Sub
+            End If
             gblnOutFlag = False
             Me.Text = "伝票検索" & If(gintIn区分 = 1, "（売上）", If(gintIn区分 = 2, "（返品）", ""))
             txtDDate.Text = If(gintIn伝票日付 = 0, "", Format(gintIn伝票日付, "0000/00/00"))

@@ -24,7 +24,6 @@ Namespace frmMCalender
             Me.btnNext.TabStop = False
             Me.dgvDays.SetBounds(8, 40, 226, 172)
             Me.dgvDays.ScrollBars = ScrollBars.None
-            Me.dgvDays.SelectionMode = DataGridViewSelectionMode.CellSelect
             Me.dgvDays.AllowUserToResizeColumns = False
             Me.dgvDays.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
             Me.dgvDays.ColumnHeadersHeight = 24

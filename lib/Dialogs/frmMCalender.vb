@@ -12,6 +12,7 @@ Namespace frmMCalender
         Public Sub New()
             InitializeComponent()
             subInitGrid(dgvDays)
+            dgvDays.SelectionMode = DataGridViewSelectionMode.CellSelect
             dgvDays.ColumnHeadersVisible = True
             For Each strDay As String In New String() {"日", "月", "火", "水", "木", "金", "土"}
                 Dim col As New DataGridViewTextBoxColumn With {.HeaderText = strDay, .Width = 32, .SortMode = DataGridViewColumnSortMode.NotSortable}
@@ -24,7 +25,10 @@ Namespace frmMCalender
         End Sub
 
         Private Sub frmMCalender_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
-            If Not Me.Visible Then Exit Sub
+            If Not Me.Visible Then
+                Me.Owner = Nothing      ' 閉じたら親を外す（Mono の終了時ファイナライザ対策）
+                Exit Sub
+            End If
             mblnOutFlag = False
             subShowMonth(If(mdtmDate.Year < 1900, Today, mdtmDate))
             Me.ActiveControl = dgvDays

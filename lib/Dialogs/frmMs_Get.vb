@@ -27,7 +27,10 @@ Namespace frmMs_Get
         End Sub
 
         Private Sub frmMs_Get_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
-            If Not Me.Visible Then Exit Sub
+            If Not Me.Visible Then
+                Me.Owner = Nothing      ' 閉じたら親を外す（Mono の終了時ファイナライザ対策）
+                Exit Sub
+            End If
             mblnOutFlag = False
             mlngOutCD = 0
             mstrOutNM = ""
@@ -73,8 +76,8 @@ Namespace frmMs_Get
                 Case Else
                     Throw New ArgumentOutOfRangeException("mintInMaster", mintInMaster, "未対応のマスタ")
             End Select
-            If pnlCond1.Visible Then strSQL &= " AND " & strCD & " BETWEEN @FROM1 AND @TO1"
-            If pnlCond2.Visible Then strSQL &= " AND " & strCD & " BETWEEN @FROM2 AND @TO2"
+            If mblnInCond1_Flag Then strSQL &= " AND " & strCD & " BETWEEN @FROM1 AND @TO1"
+            If mblnInCond2_Flag Then strSQL &= " AND " & strCD & " BETWEEN @FROM2 AND @TO2"
             strSQL &= " ORDER BY " & strCD
 
             Dim dtb As DataTable = fncGetTable(mobjCommDB.mcnnMate, strSQL, "@KAISYA", mintInKaisya, "@MAIN", mintInMasterSub,

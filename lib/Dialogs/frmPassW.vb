@@ -39,5 +39,9 @@ Namespace FrmPassWard
             subNumKeyPress(sender, e)
         End Sub
 
+        Private Sub frmPassW_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+            Me.Owner = Nothing      ' 閉じたら親を外す（Mono の終了時ファイナライザ対策）
+        End Sub
+
     End Class
 End Namespace

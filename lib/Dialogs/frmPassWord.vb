@@ -5,7 +5,10 @@ Namespace FrmPassWard
         Public mintPassWord As Integer
 
         Private Sub frmPassWord_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
-            If Not Me.Visible Then Exit Sub
+            If Not Me.Visible Then
+                Me.Owner = Nothing      ' 閉じたら親を外す（Mono の終了時ファイナライザ対策）
+                Exit Sub
+            End If
             mintPassWord = 0
             txtPass.Text = ""
             Me.ActiveControl = txtPass

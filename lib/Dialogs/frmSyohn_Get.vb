@@ -21,7 +21,10 @@ Namespace frmSyohn_Get
         End Sub
 
         Private Sub frmSyohn_Get_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
-            If Not Me.Visible Then Exit Sub
+            If Not Me.Visible Then
+                Me.Owner = Nothing      ' 閉じたら親を外す（Mono の終了時ファイナライザ対策）
+                Exit Sub
+            End If
             mblnOutFlag = False
             mlngOutCD = 0
             If mbln初期表示 Then txtNM.Text = ""

@@ -46,5 +46,9 @@ Namespace frm商品売上履歴
             Me.Close()
         End Sub
 
+        Private Sub mFrm商品売上履歴_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+            Me.Owner = Nothing      ' 閉じたら親を外す（Mono の終了時ファイナライザ対策）
+        End Sub
+
     End Class
 End Namespace

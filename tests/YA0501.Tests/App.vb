@@ -18,6 +18,27 @@ Public Module App
         Return mForm
     End Function
 
+    ''' <summary>Closes the form with F1, changes the common settings and starts it again.</summary>
+    Public Function Reopen(ByVal change As Action(Of clsCommDB.clsXml初期設定)) As frmYA0501
+        Dim frm = Open()
+        CollectClosedDialogs()
+        Press("F1")
+        WaitFor(Function() frm.IsDisposed, "close")
+        Dim objCommDB As New clsCommDB.mclsCommDB           'the settings file, as edited before a start
+        change(objCommDB.Xml初期設定)
+        objCommDB.psb共通終了()
+        objCommDB.mcnnMate.Close()
+        modYA0501.gobjCommDB = Nothing
+        Return Open()
+    End Function
+
+    ' Dialogs the form left behind are finalized while their owner still stands (Mono's form
+    ' finalizer fails on a disposed owner).
+    Public Sub CollectClosedDialogs()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+    End Sub
+
     ''' <summary>F3: clears the screen back to the mode's start.</summary>
     Public Function Cleared() As frmYA0501
         Open()
@@ -57,6 +78,6 @@ Public Module Slip
     ''' <summary>F12 and Yes to the confirmation.</summary>
     Public Function Execute() As String
         Press("F12")
-        Return AnswerMessage("Return")
+        Return AnswerMessage(DialogResult.Yes)
     End Function
 End Module

@@ -16,6 +16,7 @@ Public Class StartTests
     <Fact>
     Public Sub F1_Closes_And_SavesSignedInStaff()
         Dim frm = App.Open()
+        App.CollectClosedDialogs()
         Press("F1")
         WaitFor(Function() frm.IsDisposed, "close")
         Assert.Equal("1", clsCommDB.mclsCommDB.fncRead初期設定().Xml担当者)
