@@ -89,18 +89,17 @@ Public Module Ui
         Xdo("type --delay 60 '" & text & "'")
     End Sub
 
-    ''' <summary>Waits for a message box, returns its text and clicks the button of the answer.</summary>
+    ''' <summary>Waits for a message box, returns its text and answers it.</summary>
     Public Function AnswerMessage(Optional ByVal answer As DialogResult = DialogResult.OK) As String
         WaitFor(Function() TopForm() IsNot Nothing AndAlso TopForm().GetType.Name = "MessageBoxForm", "message box")
         Thread.Sleep(300)
         Dim box As Form = ActiveForm()
         Dim text As String = Eval(Function() CStr(box.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
-        Dim btn As Button = Eval(Function() box.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.DialogResult = answer))
-        If btn Is Nothing Then
-            Press("Return")
-        Else
-            Post(Sub() btn.PerformClick())
-        End If
+        Select Case answer
+            Case DialogResult.Yes : Press("y")              'Mono's message box takes the initial of its button
+            Case DialogResult.No : Press("n")
+            Case Else : Press("Return")
+        End Select
         WaitFor(Function() TopForm() IsNot box, "message box to close")
         Return text
     End Function
