@@ -151,4 +151,8 @@ Public Class frmYA0501_会計
         Me.DialogResult = DialogResult.Yes
     End Sub
 
+    Private Sub frmYA0501_会計_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        Me.Owner = Nothing      ' 閉じたら親を外す（Mono のファイナライザ対策）
+    End Sub
+
 End Class

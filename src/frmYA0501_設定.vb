@@ -92,4 +92,8 @@ Public Class frmYA0501_設定
         dgv項目.CurrentCell = dgv項目.Rows(intI - 1).Cells(intC)
     End Sub
 
+    Private Sub frmYA0501_設定_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        Me.Owner = Nothing      ' 閉じたら親を外す（Mono のファイナライザ対策）
+    End Sub
+
 End Class

@@ -20,7 +20,7 @@ Public Module App
 
     ''' <summary>Closes the form with F1, changes the common settings and starts it again.</summary>
     Public Function Reopen(ByVal change As Action(Of clsCommDB.clsXml初期設定)) As frmYA0501
-        Dim frm = Open()
+        Dim frm = Cleared()
         CollectClosedDialogs()
         Press("F1")
         WaitFor(Function() frm.IsDisposed, "close")
@@ -42,17 +42,24 @@ Public Module App
     ''' <summary>F3: clears the screen back to the mode's start.</summary>
     Public Function Cleared() As frmYA0501
         Open()
+        For i As Integer = 1 To 3                           'a dialog a failed test left open
+            If ActiveForm() Is mForm Then Exit For
+            Press("Escape")
+        Next
+        Run(Sub() mForm.mrsMEISAI.Focus())                 'the clerk clicks into the form (Mono gives no focus back after some dialogs)
         Press("F6")
         Press("F3")
+        WaitFor(Function() mForm.mrsMEISAI.MaxMRows = 0 AndAlso modYA0501.genmMode = modYA0501.処理Mode.新規, "cleared")
         Return mForm
     End Function
 End Module
 
 Public Module Slip
-    ''' <summary>F6, header (store 1, staff 1), Enter on the empty slip number: the next number is taken.</summary>
-    Public Function Begin() As Integer
+    ''' <summary>F6, header (store 1, customer, staff 1), Enter on the empty slip number: the next number is taken.</summary>
+    Public Function Begin(Optional ByVal strKyaku As String = "0") As Integer
         Dim frm = App.Cleared()
         Run(Sub()
+                frm.txt顧客.Text = strKyaku
                 frm.txtTenpo.Text = "1"
                 frm.txtTanto.Text = "1"
                 frm.txtDenp.Text = ""
