@@ -6,6 +6,9 @@ Imports System.Threading
 ''' </summary>
 Public Module Ui
     Private mHost As Control
+    ' Every form the program opens is kept alive for the run: Mono's form finalizer fails when it
+    ' detaches a form from an owner that is disposed or drawn on the UI thread.
+    Private ReadOnly mForms As New List(Of Form)
 
     Private Sub Start()
         If mHost IsNot Nothing Then Return
@@ -14,6 +17,13 @@ Public Module Ui
                                  mHost = New Control
                                  mHost.CreateControl()
                                  Dim h = mHost.Handle
+                                 Dim keep As New Windows.Forms.Timer With {.Interval = 20}
+                                 AddHandler keep.Tick, Sub()
+                                                           For Each frm As Form In Application.OpenForms
+                                                               If Not mForms.Contains(frm) Then mForms.Add(frm)
+                                                           Next
+                                                       End Sub
+                                 keep.Start()
                                  ready.Set()
                                  Application.Run()
                              End Sub)
