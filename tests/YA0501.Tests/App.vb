@@ -39,23 +39,30 @@ Public Module App
         GC.WaitForPendingFinalizers()
     End Sub
 
-    ''' <summary>F3: clears the screen back to the mode's start.</summary>
+    ''' <summary>F3 and F6: a clear screen in 新規.</summary>
     Public Function Cleared() As frmYA0501
         Open()
         For i As Integer = 1 To 3                           'a dialog a failed test left open
             If ActiveForm() Is mForm Then Exit For
             Press("Escape")
         Next
-        Run(Sub() mForm.mrsMEISAI.Focus())                 'the clerk clicks into the form (Mono gives no focus back after some dialogs)
+        If Eval(Function() mForm.ActiveControl Is Nothing OrElse Not mForm.ActiveControl.Focused) Then
+            Post(Sub() mForm.SelectNextControl(Nothing, True, True, True, True))   'the clerk clicks into the form (Mono gives no focus back after some dialogs)
+            Threading.Thread.Sleep(300)
+        End If
+        Press("F3")                                         'F3 clears and enables F6, which a loaded slip disables
+        For i As Integer = 1 To 3                           'a check the clear set off
+            If ActiveForm() Is mForm Then Exit For
+            Press("Return")
+        Next
         Press("F6")
-        Press("F3")
         WaitFor(Function() mForm.mrsMEISAI.MaxMRows = 0 AndAlso modYA0501.genmMode = modYA0501.処理Mode.新規, "cleared")
         Return mForm
     End Function
 End Module
 
 Public Module Slip
-    ''' <summary>F6, header (store 1, customer, staff 1), Enter on the empty slip number: the next number is taken.</summary>
+    ''' <summary>F3 F6, header (store 1, customer, staff 1), Enter on the empty slip number: the next number is taken.</summary>
     Public Function Begin(Optional ByVal strKyaku As String = "0") As Integer
         Dim frm = App.Cleared()
         Run(Sub()

@@ -48,7 +48,6 @@ Public Class ChangeTests
             End Sub)
         Press("Return")
         Assert.Contains("この売上伝票はありません", AnswerMessage())
-        Press("F6")
     End Sub
 
     <Fact>

@@ -52,6 +52,8 @@ Public Class EntryTests
         Assert.Contains("未登録", AnswerMessage())
         Assert.Equal(1, Eval(Function() frm.mrsMEISAI.MaxMRows))
         Assert.Equal("JAN", Eval(Function() frm.mrsMEISAI.ActiveCellKey))
+        Run(Sub() frm.mrsMEISAI.ActiveCell.Text = "")        'the clerk types the right JAN over it
+        Slip.AddLine("4901234567016", "1")
 
         App.Cleared()
         Run(Sub()
