@@ -46,10 +46,10 @@ Public Module App
             If ActiveForm() Is mForm Then Exit For
             Press("Escape")
         Next
-        If Eval(Function() mForm.ActiveControl Is Nothing OrElse Not mForm.ActiveControl.Focused) Then
-            Post(Sub() mForm.SelectNextControl(Nothing, True, True, True, True))   'the clerk clicks into the form (Mono gives no focus back after some dialogs)
-            Threading.Thread.Sleep(300)
-        End If
+        Post(Sub()                                          'the clerk clicks into the form (Mono gives no focus back after some dialogs)
+                 If mForm.mrsMEISAI.CanFocus Then mForm.mrsMEISAI.Focus() Else mForm.SelectNextControl(Nothing, True, True, True, True)
+             End Sub)
+        Threading.Thread.Sleep(300)
         Press("F3")                                         'F3 clears and enables F6, which a loaded slip disables
         For i As Integer = 1 To 3                           'a check the clear set off
             If ActiveForm() Is mForm Then Exit For

@@ -15,7 +15,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub F1_Closes_And_SavesSignedInStaff()
-        Dim frm = App.Open()
+        Dim frm = App.Cleared()
         App.CollectClosedDialogs()
         Press("F1")
         WaitFor(Function() frm.IsDisposed, "close")

@@ -6,9 +6,6 @@ Imports System.Threading
 ''' </summary>
 Public Module Ui
     Private mHost As Control
-    ' Every form the program opens is kept alive for the run: Mono's form finalizer fails when it
-    ' detaches a form from an owner that is disposed or drawn on the UI thread.
-    Private ReadOnly mForms As New List(Of Form)
 
     Private Sub Start()
         If mHost IsNot Nothing Then Return
@@ -19,8 +16,10 @@ Public Module Ui
                                  Dim h = mHost.Handle
                                  Dim keep As New Windows.Forms.Timer With {.Interval = 20}
                                  AddHandler keep.Tick, Sub()
+                                                           ' Mono's form finalizer fails when it detaches a form from an owner
+                                                           ' that is disposed or drawn on the UI thread: the program's forms are not finalized.
                                                            For Each frm As Form In Application.OpenForms
-                                                               If Not mForms.Contains(frm) Then mForms.Add(frm)
+                                                               GC.SuppressFinalize(frm)
                                                            Next
                                                        End Sub
                                  keep.Start()
