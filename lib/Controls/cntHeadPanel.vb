@@ -34,18 +34,18 @@ Namespace cntHaedPanel
             Refresh()
         End Sub
 
-        Protected Overrides Sub OnResize(ByVal e As EventArgs)
-            MyBase.OnResize(e)
+        Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
+            MyBase.OnLayout(e)
             subLayout()
         End Sub
 
         Private Sub subLayout()
             If mlblName(9) Is Nothing Then Exit Sub
-            Dim w As Integer = ClientSize.Width, y As Integer = ClientSize.Height - 28
+            Dim w As Integer = ClientSize.Width, y As Integer = 56
             mlblName(0).SetBounds(12, 8, w \ 2, 40)
             mlblName(1).SetBounds(w - 372, 8, 360, 24)
             mlblName(2).SetBounds(w - 372, 32, 360, 18)
-            Dim x() As Integer = {0, 0, 0, 12, 92, 172, 252, 332, 400, 470}
+            Dim x() As Integer = {0, 0, 0, 280, 360, 440, 520, 600, 668, 738}
             Dim cx() As Integer = {0, 0, 0, 80, 70, 80, 70, 68, 64, 300}
             For i As Integer = 3 To 9
                 mlblName(i).SetBounds(x(i), y, cx(i), 24)
