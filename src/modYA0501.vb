@@ -106,6 +106,7 @@ Public Module modYA0501
     Public gblnSizeNameType As Boolean
     Public gblnPrintMemo As Boolean
     Private mdec消費税率 As Decimal
+    Private mblnSYSTM As Boolean                    'システムマスタを読めたか(fncStartMain)
 
     Public gintReadMax As Integer
     Public gint小計値引区分 As Integer
@@ -156,7 +157,8 @@ Public Module modYA0501
             mobjDENP_Get = New frmDENP_Get.frmDENP_Get
             mFrmMCalender = New frmMCalender.frmMCalender
 
-            If gobjSystem.fncSYSTM_get(gintIni会社) Then gstrName = gobjSystem.mudtSYSTM(0).mstrNM
+            mblnSYSTM = gobjSystem.fncSYSTM_get(gintIni会社)
+            If mblnSYSTM Then gstrName = gobjSystem.mudtSYSTM(0).mstrNM
         Catch ex As Exception
             MessageBox.Show("起動処理に失敗しました。" & vbCrLf & ex.Message, "確認", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
@@ -164,13 +166,12 @@ Public Module modYA0501
         Return True
     End Function
 
-    ''' <summary>システムマスタの制御値を取得する。""で正常、それ以外は終了メッセージ。</summary>
+    ''' <summary>システムマスタ(fncStartMainで読込み済み)の制御値を取得する。""で正常、それ以外は終了メッセージ。</summary>
     Public Function fncInitDB() As String
-        If Not gobjSystem.fncSYSTM_get(gintIni会社) Then
+        If Not mblnSYSTM Then
             Return "システムマスタが登録されていません。" & vbCrLf & "プログラムを終了します"
         End If
         With gobjSystem.mudtSYSTM(0)
-            gstrName = .mstrNM
             mdec消費税率 = .mdecTAXRITU
             gint端数処理 = .mintHASU
             gint値引端数処理 = .mintNHASU
