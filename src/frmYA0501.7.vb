@@ -172,8 +172,8 @@ Partial Public Class frmYA0501
                 uriageKeiKin = gudtMeisai(intRow).decUKEI
             End If
 
-            ' A zero unit price shows a rate of 100 instead of computing one.
-            If uriageKin = 0 Then
+            ' A zero line total shows a rate of 100 instead of computing one.
+            If uriageKeiKin = 0 Then
                 decUKEI = 100
             Else
                 ' Rounds the discount rate up once its fraction reaches 0.1, and the caller keeps

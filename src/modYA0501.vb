@@ -247,6 +247,7 @@ Public Module modYA0501
     ''' <summary>JANコードのチェック(8桁・13桁はチェックデジットを検査)</summary>
     Public Function fncCheckJAN_Tool(ByVal strJAN As String, ByRef blnCancel As Boolean) As Boolean
         Dim strCD As String = Trim(strJAN)
+        blnCancel = False
         If strCD = "" OrElse Not IsNumeric(strCD) OrElse strCD.IndexOfAny(New Char() {"."c, "-"c, "+"c}) >= 0 Then
             MessageBox.Show("JANコードが正しくありません。", "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             blnCancel = True

@@ -66,4 +66,25 @@ Public Class ChangeTests
             App.Reopen(Sub(x) x.Xml伝票変更Pass = "0")
         End Try
     End Sub
+
+    <Fact>
+    Public Sub SlipWithQuantityZero_LoadsInDelete_F12_DeletesIt()
+        Dim intDENP = Slip.Begin()
+        Dim frm = App.Open()
+        Type("4901234567016")
+        Press("Return")
+        WaitFor(Function() frm.mrsMEISAI.ActiveCellKey = "KOSU", "quantity")
+        Slip.Execute()
+        Assert.Equal(0D, CDec(Db.Scalar("SELECT KOSU FROM URTZM WHERE DENP = @p0 AND DELDATE = 0", intDENP)))
+        Press("F8")
+        Run(Sub()
+                frm.txtTenpo.Text = "1"
+                frm.txtDenp.Text = intDENP.ToString
+                frm.txtDenp.Focus()
+            End Sub)
+        Press("Return")
+        WaitFor(Function() frm.mrsMEISAI.MaxMRows > 0, "slip loaded")
+        Slip.Execute()
+        Assert.Equal(0L, CLng(Db.Scalar("SELECT COUNT(*) FROM URTZT WHERE DENP = @p0 AND DELDATE = 0", intDENP)))
+    End Sub
 End Class

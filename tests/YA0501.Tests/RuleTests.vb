@@ -85,4 +85,20 @@ Public Class RuleTests
         Press("F1")
         WaitFor(Function() Not frmView.Visible, "preview closed")
     End Sub
+
+    <Fact>
+    Public Sub JanCheckDigitError_LeavesTheNextLineCheckShown()
+        Slip.Begin()
+        Dim frm = App.Open()
+        Type("4901234567017")
+        Press("Return")
+        Assert.Contains("チェックデジット", AnswerMessage())
+        Run(Sub()
+                frm.mrsMEISAI.ActiveCell.Text = ""
+                frm.mrsMEISAI.Focus()                       'the clerk clicks back into the grid
+            End Sub)
+        Type("4901234567061")
+        Press("Return")
+        Assert.Contains("未登録", AnswerMessage())
+    End Sub
 End Class
