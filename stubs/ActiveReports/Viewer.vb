@@ -121,7 +121,7 @@ Namespace DataDynamics.ActiveReports.Viewer
             [Next]
             Last
         End Enum
-        Private mDoc As Global.DataDynamics.ActiveReports.Document.Document
+        Private mDoc As New Global.DataDynamics.ActiveReports.Document.Document     'empty (no pages) until a report's is set
         Private ReadOnly mView As New PageView(Me)
         Private mScale As Single
         Public ReadOnly Property ReportViewer As ReportViewer

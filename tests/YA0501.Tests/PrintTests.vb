@@ -66,4 +66,30 @@ Public Class PrintTests
             App.Reopen(Sub(x) x.XmlPrintMode = "1")
         End Try
     End Sub
+
+    <Fact>
+    Public Sub PrintMode0_F10ShowsTheEmptyViewer_F9PrintsNothing()
+        App.Reopen(Sub(x) x.XmlPrintMode = "0")
+        Dim frmView As frmViewYA0501 = Nothing
+        Try
+            Slip.Begin()
+            Slip.AddLine("4901234567016", "1")
+            Slip.Execute()
+            Press("F9")
+            frmView = WaitForm(Of frmViewYA0501)()
+            Press("F10")
+            WaitFor(Function() frmView.Viewer2.Visible, "empty viewer")
+            Assert.Equal(0, Eval(Function() frmView.Viewer2.Document.Pages.Count))
+            Dim intPdf As Integer = PdfCount()
+            Press("F9")
+            WaitFor(Function() TopForm() IsNot frmView, "print dialog")
+            Press("Return")
+            WaitFor(Function() Not frmView.Visible, "preview closed")
+            Threading.Thread.Sleep(3000)
+            Assert.Equal(intPdf, PdfCount())
+        Finally
+            If frmView IsNot Nothing Then Run(Sub() frmView.Dispose()) 'its tools are for mode 0: the next start builds the preview anew
+            App.Reopen(Sub(x) x.XmlPrintMode = "1")
+        End Try
+    End Sub
 End Class

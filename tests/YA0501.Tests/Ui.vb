@@ -16,8 +16,9 @@ Public Module Ui
                                  Dim h = mHost.Handle
                                  Dim keep As New Windows.Forms.Timer With {.Interval = 20}
                                  AddHandler keep.Tick, Sub()
-                                                           ' Mono's form finalizer fails when it detaches a form from an owner
-                                                           ' that is disposed or drawn on the UI thread: the program's forms are not finalized.
+                                                           ' Mono's form finalizer fails when it detaches a form from an owner that is disposed or
+                                                           ' drawn on the UI thread. The program's App.config lets it go on; the test runner does not
+                                                           ' read that config, so here the program's forms are not finalized.
                                                            For Each frm As Form In Application.OpenForms
                                                                GC.SuppressFinalize(frm)
                                                            Next
