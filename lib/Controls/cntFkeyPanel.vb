@@ -118,14 +118,15 @@ Namespace cntFkeyPanel
             subMouse(False, i)
         End Sub
 
-        Protected Overrides Sub OnResize(ByVal e As EventArgs)
-            MyBase.OnResize(e)
+        ' 配置は Layout で(フォームの拡大縮小がボタンを縮尺した後にパネルに合わせる)
+        Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
+            MyBase.OnLayout(e)
             subLayout()
         End Sub
 
         ' 上段: メッセージ行(右端にプログレスバー)、下段: 4 個ずつ 3 組のキー
         Private Sub subLayout()
-            If mbtnKey(1) Is Nothing Then Exit Sub
+            If mbtnKey(12) Is Nothing Then Exit Sub
             Dim w As Integer = ClientSize.Width, h As Integer = ClientSize.Height
             Dim hMsg As Integer = Math.Min(26, h \ 3)
             mpbrBar.SetBounds(w - w \ 4 - 2, 2, w \ 4, hMsg - 2)

@@ -47,8 +47,9 @@ Namespace cntHaedPanel
             mlblName(2).SetBounds(w - 372, 32, 360, 18)
             Dim x() As Integer = {0, 0, 0, 280, 360, 440, 520, 600, 668, 738}
             Dim cx() As Integer = {0, 0, 0, 80, 70, 80, 70, 68, 64, 300}
+            Dim f As Single = w / 1012.0F           '見出し行は幅 1012 の設計位置を幅に比例させる(フォームの拡大縮小に合わせる)
             For i As Integer = 3 To 9
-                mlblName(i).SetBounds(x(i), y, cx(i), 24)
+                mlblName(i).SetBounds(CInt(x(i) * f), y, CInt(cx(i) * f), 24)
             Next
         End Sub
     End Class
