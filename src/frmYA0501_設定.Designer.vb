@@ -14,50 +14,36 @@ Partial Class frmYA0501_設定
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.lblPrinter = New System.Windows.Forms.Label
-        Me.cboPrinter = New System.Windows.Forms.ComboBox
         Me.dgv項目 = New System.Windows.Forms.DataGridView
         Me.btn確定 = New System.Windows.Forms.Button
         Me.btn取消 = New System.Windows.Forms.Button
         CType(Me.dgv項目, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'lblPrinter
-        '
-        Me.lblPrinter.Location = New System.Drawing.Point(12, 16)
-        Me.lblPrinter.Size = New System.Drawing.Size(80, 20)
-        Me.lblPrinter.Text = "プリンタ"
-        '
-        'cboPrinter
-        '
-        Me.cboPrinter.Location = New System.Drawing.Point(96, 12)
-        Me.cboPrinter.Size = New System.Drawing.Size(320, 20)
-        Me.cboPrinter.TabIndex = 0
-        '
         'dgv項目
         '
         Me.dgv項目.AllowUserToAddRows = False
         Me.dgv項目.AllowUserToDeleteRows = False
         Me.dgv項目.AllowUserToResizeRows = False
-        Me.dgv項目.Location = New System.Drawing.Point(12, 44)
+        Me.dgv項目.Location = New System.Drawing.Point(12, 12)
         Me.dgv項目.RowHeadersVisible = False
         Me.dgv項目.Size = New System.Drawing.Size(900, 262)
-        Me.dgv項目.TabIndex = 1
+        Me.dgv項目.TabIndex = 0
         '
         'btn確定
         '
-        Me.btn確定.Location = New System.Drawing.Point(682, 318)
+        Me.btn確定.Location = New System.Drawing.Point(682, 286)
         Me.btn確定.Size = New System.Drawing.Size(110, 30)
-        Me.btn確定.TabIndex = 2
+        Me.btn確定.TabIndex = 1
         Me.btn確定.Text = "確定(F12)"
         '
         'btn取消
         '
         Me.btn取消.CausesValidation = False
         Me.btn取消.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.btn取消.Location = New System.Drawing.Point(802, 318)
+        Me.btn取消.Location = New System.Drawing.Point(802, 286)
         Me.btn取消.Size = New System.Drawing.Size(110, 30)
-        Me.btn取消.TabIndex = 3
+        Me.btn取消.TabIndex = 2
         Me.btn取消.Text = "取消(Esc)"
         '
         'frmYA0501_設定
@@ -65,9 +51,7 @@ Partial Class frmYA0501_設定
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.btn取消
-        Me.ClientSize = New System.Drawing.Size(924, 360)
-        Me.Controls.Add(Me.lblPrinter)
-        Me.Controls.Add(Me.cboPrinter)
+        Me.ClientSize = New System.Drawing.Size(924, 328)
         Me.Controls.Add(Me.dgv項目)
         Me.Controls.Add(Me.btn確定)
         Me.Controls.Add(Me.btn取消)
@@ -83,8 +67,6 @@ Partial Class frmYA0501_設定
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents lblPrinter As System.Windows.Forms.Label
-    Friend WithEvents cboPrinter As System.Windows.Forms.ComboBox
     Friend WithEvents dgv項目 As System.Windows.Forms.DataGridView
     Friend WithEvents btn確定 As System.Windows.Forms.Button
     Friend WithEvents btn取消 As System.Windows.Forms.Button

@@ -1,6 +1,6 @@
 '************************************************************************************************
 '*　フォーム名      ：frmYA0501_設定
-'*　機能          　 ：画面設定(プリンタ名と画面項目1～10の定義 gudt項目Data)
+'*　機能          　 ：画面設定(画面項目1～10の定義 gudt項目Data。プリンタ名(0)は設定ファイルのまま)
 '************************************************************************************************
 Public Class frmYA0501_設定
 
@@ -24,10 +24,6 @@ Public Class frmYA0501_設定
                                  .intTabStop.ToString, .intFocus.ToString, .strNewSet & "", .strMemo1 & "", .strMemo2 & "")
             End With
         Next
-        For Each strName As String In System.Drawing.Printing.PrinterSettings.InstalledPrinters
-            cboPrinter.Items.Add(strName)
-        Next
-        cboPrinter.Text = Trim(gudt項目Data(0).strName & "")
     End Sub
 
     Private Sub frmYA0501_設定_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
@@ -81,7 +77,6 @@ Public Class frmYA0501_設定
             End With
         Next
         udtW(0) = gudt項目Data(0)
-        udtW(0).strName = cboPrinter.Text.Trim
         gudt項目Data = udtW
         Me.DialogResult = DialogResult.Yes
     End Sub
