@@ -35,7 +35,6 @@ Namespace cntFkeyPanel
                 Controls.Add(mbtnKey(i))
             Next
             mcntFP_Init()
-            subLayout()
         End Sub
 
         Public Sub mcntFP_Init()

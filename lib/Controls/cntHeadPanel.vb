@@ -17,7 +17,6 @@ Namespace cntHaedPanel
             mlblName(1).TextAlign = ContentAlignment.MiddleRight
             mlblName(2).TextAlign = ContentAlignment.MiddleRight
             mcntHP_Init()
-            subLayout()
         End Sub
 
         Public Sub mcntHP_Init()
