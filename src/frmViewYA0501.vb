@@ -211,6 +211,8 @@ Public Class frmViewYA0501
                     '□CrystalやActiveReportにはこの設定をするとプリンタにフィットさせる仕様があるので
                     '印刷範囲が大きくなると設定を無効にする
                     Viewer2.Document.Printer.PrinterSettings = objDLG.PrinterSettings
+                    ' The receipt prints all its pages, whatever range was chosen for the slips.
+                    Viewer2.Document.Printer.PrinterSettings.PrintRange = Printing.PrintRange.AllPages
                     Viewer2.Document.Print(False, False, False)
                 End If
             End If

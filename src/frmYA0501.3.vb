@@ -505,6 +505,7 @@ Partial Public Class frmYA0501
         strSQL &= " WHERE "
 
         strSQL &= "      A.S_DATE  = G.S_DATE " ''会社、日付、伝票は同じ
+        strSQL &= "  AND A.KAISYA = G.KAISYA "
         strSQL &= "  AND A.TENPO  = G.TENPO "
         strSQL &= "  AND A.REGNO  = G.REGNO"
         strSQL &= "  AND A.KUBN  = G.KUBN "

@@ -161,13 +161,13 @@ Partial Public Class frmYA0501
             .mcntFPcolFColor(17) = Color.Black
 
             .mcntFPintF_FUNC(19) = False
-            .mcntFPstrL_NAME(19) = "F7"
+            .mcntFPstrL_NAME(19) = "F7 "
             .mcntFPstrB_NAME(19) = "商品履歴"
             .mcntFPcolBColor(19) = gcolB変更
             .mcntFPcolFColor(19) = gcolF変更
 
             .mcntFPintF_FUNC(20) = False
-            .mcntFPstrL_NAME(20) = "F8"
+            .mcntFPstrL_NAME(20) = "F8 "
             .mcntFPstrB_NAME(20) = "顧客履歴"
             .mcntFPcolBColor(20) = gcolB削除
             .mcntFPcolFColor(20) = gcolF削除

@@ -489,6 +489,7 @@ Partial Public Class frmYA0501
                         mrsMEISAI.ActiveCell.Text = lngCode.ToString
                         mrsMEISAI.Focus()
                         mrsMEISAI.ActiveCellKey = "KOSU"
+                        e.Handled = True
                     End If
                 End If
             Case Else

@@ -335,6 +335,7 @@ Partial Public Class frmYA0501
                                 gudtMeisai(intLOOP2).decURKEN += 1
                                 positiveCount += 1
                             End If
+                            If gudtMeisai(intLOOP2).decKOSU <> 0 Then gudtMeisai(intLOOP2).decURKIN = gudtMeisai(intLOOP2).decURKEN / gudtMeisai(intLOOP2).decKOSU
                         End If
                     End If
                 Next
@@ -387,6 +388,7 @@ Partial Public Class frmYA0501
                                 gudtMeisai(intLOOP2).decURKES -= 1
                                 positiveCount += 1
                             End If
+                            If gudtMeisai(intLOOP2).decKOSU <> 0 Then gudtMeisai(intLOOP2).decURKINS = gudtMeisai(intLOOP2).decURKES / gudtMeisai(intLOOP2).decKOSU
                         End If
                     End If
                 Next

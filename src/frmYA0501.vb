@@ -84,6 +84,7 @@ Partial Public Class frmYA0501
             ' ShowDialog blocks until the history dialog closes, so the repaint and the focus
             ' change run only after it.
             frm履歴.ShowDialog()
+            frm履歴.Dispose()
 
             '再表示
             Me.Refresh()
@@ -123,6 +124,7 @@ Partial Public Class frmYA0501
             End With
             ' This blocks until the dialog closes, and the repaint follows it.
             frm履歴.ShowDialog()
+            frm履歴.Dispose()
 
             '再表示
             Me.Refresh()

@@ -211,16 +211,20 @@ Public Class rptReceipt
             Else
                 Fields("JAN").Value = gdtbPrint.Rows(mintI).Item("JAN")
                 Fields("JAN_NM").Value = gdtbPrint.Rows(mintI).Item("JAN_NM")
+                Fields("HINBAN").Value = gdtbPrint.Rows(mintI).Item("HINBAN")
 
                 If Not gblnColorNameType Then
 
                     Fields("COLOR").Value = fncGetNM_MyTable(gdtbCOLOR, gdtbPrint.Rows(mintI).Item("COLOR"))                                                            'Modified 2012/05/10
+                Else
+                    Fields("COLOR").Value = gdtbPrint.Rows(mintI).Item("COLOR")
                 End If
 
                 If Not gblnSizeNameType Then
 
                     Fields("SSIZE").Value = fncGetSIZE_NM(6, CInt(Val(gdtbPrint.Rows(mintI).Item("SSIZE"))), 0)                                                               'Modified 2012/05/10
-
+                Else
+                    Fields("SSIZE").Value = gdtbPrint.Rows(mintI).Item("SSIZE")
                 End If
             End If
 
@@ -252,7 +256,8 @@ Public Class rptReceipt
     Private Sub GroupHeader5_AfterPrint(ByVal sender As Object, ByVal e As System.EventArgs) Handles GroupHeader5.AfterPrint
 
         mintLineCnt = 0
-        mintLineGyo = 0
+        '改ページで繰り返すヘッダーでは行番号を続ける
+        If CInt(txtPageNum.Text) = 1 Then mintLineGyo = 0
 
     End Sub
 

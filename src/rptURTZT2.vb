@@ -131,12 +131,17 @@ Public Class rptURTZT2
             Else
                 Fields("JAN").Value = gdtbPrint.Rows(mintI).Item("JAN")
                 Fields("JAN_NM").Value = gdtbPrint.Rows(mintI).Item("JAN_NM")
-                ' When the flag is True, the colour field is not set here.
+                Fields("HINBAN").Value = gdtbPrint.Rows(mintI).Item("HINBAN")
+                ' When the flag is True, the colour field takes the name the query read.
                 If gblnColorNameType = False Then
                     Fields("COLOR").Value = fncGetNM_MyTable(gdtbCOLOR, gdtbPrint.Rows(mintI).Item("COLOR"))
+                Else
+                    Fields("COLOR").Value = gdtbPrint.Rows(mintI).Item("COLOR")
                 End If
                 If gblnSizeNameType = False Then
                     Fields("SSIZE").Value = fncGetSIZE_NM(6, CInt(Val(gdtbPrint.Rows(mintI).Item("SSIZE"))), 0)
+                Else
+                    Fields("SSIZE").Value = gdtbPrint.Rows(mintI).Item("SSIZE")
                 End If
             End If
 
@@ -164,11 +169,12 @@ Public Class rptURTZT2
 
     ''' <summary>
     ''' Both counters restart after the slip header, so item numbering and the twelve-line count
-    ''' begin again for each slip.
+    ''' begin again for each slip. The header repeated on a later page of the slip keeps the
+    ''' numbering.
     ''' </summary>
     Private Sub GroupHeader5_AfterPrint(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GroupHeader5.AfterPrint
         mintLineCnt = 0
-        mintLineGyo = 0
+        If CType(txtPageNum.Text, Integer) = 1 Then mintLineGyo = 0
     End Sub
 
     Private Sub GroupHeader5_BeforePrint(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GroupHeader5.BeforePrint
@@ -185,7 +191,7 @@ Public Class rptURTZT2
     End Sub
 
     Private Sub GroupFooter5_BeforePrint(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GroupFooter5.BeforePrint
-        If txtNEBK.Text <> "0" And 0 Then
+        If txtNEBK.Text <> "0" Then
             Me.shp小計値引.Visible = True
             Me.lbl小計値引.Visible = True
             Me.txtNEBK.Visible = True

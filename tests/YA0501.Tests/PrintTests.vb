@@ -37,19 +37,37 @@ Public Class PrintTests
             Slip.AddLine("4901234567016", i.ToString)
         Next
         Slip.Execute()
-        Slip.Begin()
+        Dim intDENP = Slip.Begin()
         Slip.AddLine("4901234567023", "1")
-        Slip.Execute()
+        Press("F5")                                         'checkout with a discount of 100 saves the slip
+        Dim dlg = WaitForm(Of frmYA0501_会計)()
+        Type("100")
+        Press("Return", "F12")
+        WaitFor(Function() dlg.IsDisposed OrElse Not dlg.Visible, "checkout closed")
+        WaitFor(Function() CLng(Db.Scalar("SELECT COUNT(*) FROM URTZT WHERE DENP = @p0", intDENP)) = 2, "saved")
+        'another company's slip with the same keys
+        Db.Scalar("CREATE TEMPORARY TABLE T AS SELECT * FROM URTZM WHERE DENP = @p0; UPDATE T SET KAISYA = 2; INSERT INTO URTZM SELECT * FROM T", intDENP)
         Press("F9")
         Dim frmView = WaitForm(Of frmViewYA0501)()
+        Assert.Equal(14, Eval(Function() modYA0501.gdtbPrint.Rows.Count))
         Assert.Equal(3, Eval(Function() frmView.Viewer1.Document.Pages.Count))
         Assert.Equal(3, Eval(Function() frmView.Viewer2.Document.Pages.Count))
+        Assert.True(Eval(Function() frmView.Viewer1.Document.Pages(2).Items.Exists(Function(x) x.Text = "小計値引")))
+        Dim intSlip, intReceipt As Integer
+        Run(Sub()
+                AddHandler frmView.Viewer1.Document.Printer.PrintPage, Sub() intSlip += 1
+                AddHandler frmView.Viewer2.Document.Printer.PrintPage, Sub() intReceipt += 1
+            End Sub)
         Dim intPdf As Integer = PdfCount()
         Press("F9")
         WaitFor(Function() TopForm() IsNot frmView, "print dialog")
+        Press("alt+g", "alt+f")
+        Type("2")                                           'slips: pages 2 to 3
         Press("Return")
         WaitFor(Function() Not frmView.Visible, "preview closed")
         WaitFor(Function() PdfCount() >= intPdf + 2, "two PDFs", 60)
+        Assert.Equal(2, intSlip)
+        Assert.Equal(3, intReceipt)
         Assert.Equal(0L, Targets())
     End Sub
 
