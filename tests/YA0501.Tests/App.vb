@@ -89,6 +89,20 @@ Public Module Slip
         WaitFor(Function() frm.mrsMEISAI.ActiveMRowIndex = rows AndAlso frm.mrsMEISAI.ActiveCellKey = "JAN", "next row")
     End Sub
 
+    ''' <summary>F8, store 1 and the slip number, Enter: the slip is loaded in 削除.</summary>
+    Public Sub LoadForDelete(ByVal intDENP As Integer)
+        Dim frm = App.Open()
+        Press("F8")
+        WaitFor(Function() modYA0501.genmMode = modYA0501.処理Mode.削除, "delete mode")
+        Run(Sub()
+                frm.txtTenpo.Text = "1"
+                frm.txtDenp.Text = intDENP.ToString
+                frm.txtDenp.Focus()
+            End Sub)
+        Press("Return")
+        WaitFor(Function() frm.mrsMEISAI.MaxMRows > 0, "slip loaded")
+    End Sub
+
     ''' <summary>F12 and Yes to the confirmation.</summary>
     Public Function Execute() As String
         Press("F12")

@@ -30,15 +30,7 @@ Public Class ChangeTests
         Slip.AddLine("4901234567023", "2")
         Slip.Execute()
         Dim frm = App.Open()
-        Press("F8")
-        WaitFor(Function() modYA0501.genmMode = modYA0501.処理Mode.削除, "delete mode")
-        Run(Sub()
-                frm.txtTenpo.Text = "1"
-                frm.txtDenp.Text = intDENP.ToString
-                frm.txtDenp.Focus()
-            End Sub)
-        Press("Return")
-        WaitFor(Function() frm.mrsMEISAI.MaxMRows > 0, "slip loaded")
+        Slip.LoadForDelete(intDENP)
         Slip.Execute()
         Assert.Equal(0L, CLng(Db.Scalar("SELECT COUNT(*) FROM URTZT WHERE DENP = @p0 AND DELDATE = 0", intDENP)))
 
@@ -76,14 +68,7 @@ Public Class ChangeTests
         WaitFor(Function() frm.mrsMEISAI.ActiveCellKey = "KOSU", "quantity")
         Slip.Execute()
         Assert.Equal(0D, CDec(Db.Scalar("SELECT KOSU FROM URTZM WHERE DENP = @p0 AND DELDATE = 0", intDENP)))
-        Press("F8")
-        Run(Sub()
-                frm.txtTenpo.Text = "1"
-                frm.txtDenp.Text = intDENP.ToString
-                frm.txtDenp.Focus()
-            End Sub)
-        Press("Return")
-        WaitFor(Function() frm.mrsMEISAI.MaxMRows > 0, "slip loaded")
+        Slip.LoadForDelete(intDENP)
         Slip.Execute()
         Assert.Equal(0L, CLng(Db.Scalar("SELECT COUNT(*) FROM URTZT WHERE DENP = @p0 AND DELDATE = 0", intDENP)))
     End Sub

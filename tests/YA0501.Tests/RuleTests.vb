@@ -70,14 +70,7 @@ Public Class RuleTests
         WaitFor(Function() frm.lblTotal.Text = "2,000", "department line total")
         Slip.Execute()
         Assert.Equal(20L, CLng(Db.Scalar("SELECT BUMON FROM URTZM WHERE DENP = @p0 AND JAN = 0 AND DELDATE = 0", intDENP)))
-        Press("F8")
-        Run(Sub()
-                frm.txtTenpo.Text = "1"
-                frm.txtDenp.Text = intDENP.ToString
-                frm.txtDenp.Focus()
-            End Sub)
-        Press("Return")
-        WaitFor(Function() frm.mrsMEISAI.MaxMRows > 0, "slip loaded")
+        Slip.LoadForDelete(intDENP)
         Press("F9")
         Dim frmView = WaitForm(Of frmViewYA0501)()
         Assert.Equal(1, Eval(Function() modYA0501.gdtbPrint.Rows.Count))
