@@ -114,7 +114,7 @@ Public Class frmViewYA0501
 
     End Sub
 
-    Private Sub frmVieWMT0401_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmViewYA0501_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Ones digit 2 starts on Viewer2. Every other value starts on Viewer1.
         If gintPrintMode Mod 10 = 2 Then
@@ -128,7 +128,7 @@ Public Class frmViewYA0501
     End Sub
 
 
-    Private Sub frmVieWMT0401_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub frmViewYA0501_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 
         Me.Refresh()
 
@@ -141,7 +141,7 @@ Public Class frmViewYA0501
     '機能説明 
     '備  考   
     '*********************************************************************************
-    Private Sub frmVieWMT0401_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub frmViewYA0501_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
 
         If e.KeyCode = Keys.F1 Then
             'キー操作でレポートビューワーボタン"終了"と同じ動作をさせるため↓

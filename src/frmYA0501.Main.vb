@@ -536,11 +536,11 @@ Partial Public Class frmYA0501
                 End If
                 CntFP.cntsubFP_Disp(1)
             Case 17     '設定
-                Dim frm设定 As New frmYA0501_設定
-                frm设定.ShowDialog()
+                Dim frm設定 As New frmYA0501_設定
+                frm設定.ShowDialog()
                 ' The settings are saved first, so the reread below loads the file just written
                 ' before the screen is rebuilt.
-                If frm设定.DialogResult = Windows.Forms.DialogResult.Yes Then
+                If frm設定.DialogResult = Windows.Forms.DialogResult.Yes Then
                     subSaveMyXML()
 
                     subXml_画面定義_Read()
@@ -551,7 +551,7 @@ Partial Public Class frmYA0501
                     subSetFocus_KeyControl()
                 End If
 
-                frm设定 = Nothing
+                frm設定 = Nothing
                 CntFP.cntsubFP_Disp(1)
 
             Case 19 '商品売上履歴

@@ -1,4 +1,4 @@
-Imports ActiveReports.Viewer
+Imports DataDynamics.ActiveReports.Viewer
 
 Partial Public Class frmYA0501
     Inherits System.Windows.Forms.Form
@@ -54,7 +54,7 @@ Partial Public Class frmYA0501
 
 #End Region
 
-#Region " Folkに取得データを表示する "
+#Region " Gridに取得データを表示する "
     Private Sub subDisp_MrsGrid(ByVal udtkey As clsURTZ.ClsURTZ.Data_Key, ByVal intReadMax As Integer)
         Dim blnFind As Boolean
         Dim strNEBK_Day As String = ""

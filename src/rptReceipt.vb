@@ -21,7 +21,7 @@ Public Class rptReceipt
 
 #End Region
 
-    Private Sub rptMT0401_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
+    Private Sub rptReceipt_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
 
         '====================================
         '伝票切替は、新規ページに出力２
@@ -190,7 +190,7 @@ Public Class rptReceipt
 
     End Sub
 
-    Private Sub rptURTZ_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub rptReceipt_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
 
         ' Reading past the last row ends the report; an empty table gives no detail rows.
         If mintI > gdtbPrint.Rows.Count - 1 Then

@@ -18,7 +18,7 @@ Public Class rptURTZT2
     End Sub
 
 
-    Private Sub rptMT0401_DataInitialize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.DataInitialize
+    Private Sub rptURTZT2_DataInitialize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.DataInitialize
         ' Bind the fields appropriately so they show real data.
 
         With Me.GroupHeader1
@@ -113,7 +113,7 @@ Public Class rptURTZT2
 
     End Sub
 
-    Private Sub rptURTZ_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
+    Private Sub rptURTZT2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
 
         ' Rows come from gdtbPrint by position. EOF is raised once mintI passes the last row, so
         ' an empty table ends the report at once.
