@@ -40,7 +40,7 @@ Partial Public Class frmYA0501
                     Case 9
                         ' A blank or 0 setting leaves the date empty; any other number fills in
                         ' today's date. OrElse stops CInt from being called on a blank value.
-                        If Trim(gudt項目Data(ii).strNewSet) = "" OrElse CType(CInt(gudt項目Data(ii).strNewSet), Integer) = 0 Then
+                        If Trim(gudt項目Data(ii).strNewSet) = "" OrElse CInt(gudt項目Data(ii).strNewSet) = 0 Then
                             mctrlKey(ii).Text = ""
                         Else
                             mctrlKey(ii).Text = Format(Today, "yyyy/MM/dd")
@@ -179,9 +179,7 @@ Partial Public Class frmYA0501
         Dim intIndex As Integer
         Dim lngCode As Long
         If e.KeyCode = Keys.Home Then
-            Dim bln分析付き As Boolean
             intIndex = 22
-            bln分析付き = True
             lngCode = fnc検索ByMasterGet(intIndex, lbl顧客NM)
             If lngCode > -1 Then
                 txt顧客.Text = lngCode.ToString
@@ -198,9 +196,7 @@ Partial Public Class frmYA0501
         Dim lngCode As Long
 
         If txt顧客.Enabled = True Then
-            Dim bln分析付き As Boolean
             intIndex = 22
-            bln分析付き = True
             lngCode = fnc検索ByMasterGet(intIndex, lbl顧客NM)
             If lngCode > -1 Then
                 txt顧客.Text = lngCode.ToString

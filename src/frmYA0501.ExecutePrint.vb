@@ -50,8 +50,8 @@ Partial Public Class frmYA0501
                 Me.CntFP.mcntFPstrB_NAME(12) = modYA0501.gstrFunc12Nm
                 ' A new slip always uses register 999 and locks the field. Change and delete modes
                 ' unlock it so that an existing slip's register can be entered.
-                CType(txtRegi, TextBox).Text = "999"
-                CType(txtRegi, Control).Enabled = False
+                txtRegi.Text = "999"
+                txtRegi.Enabled = False
 
             Case modYA0501.処理Mode.変更
                 Me.BackColor = gcolB変更
@@ -62,7 +62,7 @@ Partial Public Class frmYA0501
                 Me.lbl処理区分.Text = gstr変更処理
                 mrsMEISAI.EditType = EditType.Change
                 Me.CntFP.mcntFPstrB_NAME(12) = modYA0501.gstrFunc12Nm
-                CType(txtRegi, Control).Enabled = True
+                txtRegi.Enabled = True
 
             Case modYA0501.処理Mode.削除
                 Me.BackColor = gcolB削除
@@ -71,11 +71,10 @@ Partial Public Class frmYA0501
                 Me.lbl処理区分.Text = gstr新規処理
                 Me.lbl処理区分.ForeColor = modYA0501.gcolF削除
                 Me.lbl処理区分.Text = gstr削除処理
-                ' Delete mode switches the sheet edit type and renames F12 to 実行. The other modes
-                ' use the name from modYA0501.
+                ' Delete mode switches the sheet edit type to Delete.
                 mrsMEISAI.EditType = EditType.Delete
-                Me.CntFP.mcntFPstrB_NAME(12) = "実行"
-                CType(txtRegi, Control).Enabled = True
+                Me.CntFP.mcntFPstrB_NAME(12) = modYA0501.gstrFunc12Nm
+                txtRegi.Enabled = True
         End Select
 
     End Sub
@@ -295,7 +294,6 @@ Partial Public Class frmYA0501
     Private Function fncDbWrite(ByVal enmMode As YA0501.modYA0501.処理Mode) As Boolean
         Dim blnRet As Boolean
         Dim strMsg As String = ""
-        Dim strMode As String = ""
         Me.Cursor = Cursors.WaitCursor
         CntFP.mcntFPstrMsg = "データの更新中・・・"
         CntFP.cntsubFP_Disp(5)

@@ -192,7 +192,7 @@ Partial Public Class frmYA0501
 
             Dim aryShortCut As MKeyAction()
 
-            aryShortCut = New MKeyAction() {CType(22, MKeyAction)}
+            aryShortCut = New MKeyAction() {MKeyAction.MoveNext}
             .Shortcuts.Add(Keys.Enter, aryShortCut)
             .Shortcuts.Add(Keys.F4, New Integer() {-1})
 
@@ -317,18 +317,16 @@ Partial Public Class frmYA0501
     ''' throws, and the error ends the program in subXml_画面定義_Read.
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim w_Data As Integer = intI
-
-        gudt項目Data(w_Data).strName = strData(0)
-        gudt項目Data(w_Data).intLevel = CInt(strData(1))
-        gudt項目Data(w_Data).intInit = CInt(strData(2))
-        gudt項目Data(w_Data).intIndex = CInt(strData(3))
-        gudt項目Data(w_Data).intTabStop = CInt(strData(4))
-        gudt項目Data(w_Data).intFocus = CInt(strData(5))
-        gudt項目Data(w_Data).strNewSet = strData(6).Trim
-        gudt項目Data(w_Data).strMemo1 = strData(7).Trim.TrimEnd()
+        gudt項目Data(intI).strName = strData(0)
+        gudt項目Data(intI).intLevel = CInt(strData(1))
+        gudt項目Data(intI).intInit = CInt(strData(2))
+        gudt項目Data(intI).intIndex = CInt(strData(3))
+        gudt項目Data(intI).intTabStop = CInt(strData(4))
+        gudt項目Data(intI).intFocus = CInt(strData(5))
+        gudt項目Data(intI).strNewSet = strData(6).Trim
+        gudt項目Data(intI).strMemo1 = strData(7).Trim.TrimEnd()
         ' Only trailing spaces are removed from memo2, so leading spaces are kept.
-        gudt項目Data(w_Data).strMemo2 = strData(8).TrimEnd()
+        gudt項目Data(intI).strMemo2 = strData(8).TrimEnd()
 
     End Sub
     Private Sub sub画面項目セット処理()
@@ -362,20 +360,18 @@ Partial Public Class frmYA0501
         If lblコメント IsNot Nothing Then lblコメント.Visible = False
 
 
-        Dim w_Data As Integer = intI
-
         ' Every control was hidden above, so an item with level 0 or below stays hidden and keeps
         ' its designer tab order.
-        If gudt項目Data(w_Data).intLevel > 0 Then
+        If gudt項目Data(intI).intLevel > 0 Then
 
             '   レベルあり、ラベル、テキストボックス、コンボボックス
             If lbl項目名 IsNot Nothing Then lbl項目名.Visible = True
             NnsTxt.Visible = True
 
-            If lbl項目名 IsNot Nothing Then lbl項目名.Text = Trim(gudt項目Data(w_Data).strName)
-            NnsTxt.TabIndex = gudt項目Data(w_Data).intIndex
+            If lbl項目名 IsNot Nothing Then lbl項目名.Text = Trim(gudt項目Data(intI).strName)
+            NnsTxt.TabIndex = gudt項目Data(intI).intIndex
             ' A nonzero setting value gives True.
-            NnsTxt.TabStop = gudt項目Data(w_Data).intTabStop          'タブストップ
+            NnsTxt.TabStop = gudt項目Data(intI).intTabStop          'タブストップ
 
 
             If lblコメント IsNot Nothing Then lblコメント.Visible = True
@@ -461,7 +457,7 @@ Partial Public Class frmYA0501
 
     Private Sub txtTenpo_Validated(sender As Object, e As EventArgs) Handles txtTenpo.Validated
         Me.lblTenpoNM.Text = fncGetNM_MyTable(modYA0501MF_Get.gdtbTENPO,
-                                     fncCheck_CInt(CType(txtTenpo, NnsTextBox.NnsTextBox).Text))
+                                     fncCheck_CInt(txtTenpo.Text))
         lblTenpoNM.Refresh()
 
     End Sub
@@ -469,19 +465,17 @@ Partial Public Class frmYA0501
         Dim lng得意先CD As Long
         Dim Bln得意先 As Boolean
 
-        lng得意先CD = fncCheck_CLng(CType(txt顧客, NnsTextBox.NnsTextBox).Text)
+        lng得意先CD = fncCheck_CLng(txt顧客.Text)
         ' When a customer label code is set, the entered number is taken as a label code and
         ' converted first. If the conversion fails, the message is shown and the customer master
         ' lookup is skipped.
         If gintKYAKU_Lable_CD > 0 Then
-            Dim objJAN As cls共通.mClsＪＡＮ管理
-            objJAN = gobj共通JAN
-            objJAN.mlngInJAN = lng得意先CD
-            objJAN.mintKYAKU_Label_CD = gintKYAKU_Lable_CD
+            gobj共通JAN.mlngInJAN = lng得意先CD
+            gobj共通JAN.mintKYAKU_Label_CD = gintKYAKU_Lable_CD
 
-            If objJAN.Fnc顧客ラベル処理() = True Then
+            If gobj共通JAN.Fnc顧客ラベル処理() = True Then
 
-                lng得意先CD = objJAN.mlngOutJAN
+                lng得意先CD = gobj共通JAN.mlngOutJAN
                 txt顧客.Text = gobj共通JAN.mlngOutJAN.ToString
             Else
                 Dim strMsg As String = "得意先ｺｰﾄﾞの値が正しくありません。"
@@ -491,7 +485,6 @@ Partial Public Class frmYA0501
                 lbl顧客NM.Text = "得意先コード 未登録"
                 Exit Sub
             End If
-            objJAN = Nothing
         End If
 
         gobjKmf.mintKaisya = gintIni会社
@@ -511,17 +504,17 @@ Partial Public Class frmYA0501
     End Sub
     Private Sub txt客層_Validated(sender As Object, e As EventArgs) Handles txt客層.Validated
         lbl客層NM.Text = fncGetNM_MyTable(modYA0501MF_Get.gdtbKYAKUSOU,
-                                     fncCheck_CInt(CType(txt客層, NnsTextBox.NnsTextBox).Text))
+                                     fncCheck_CInt(txt客層.Text))
         ' A zero segment code shows an empty name rather than the not-registered text.
         If lbl客層NM.Text = "未登録" AndAlso
-           (fncCheck_CLng(CType(txt客層, NnsTextBox.NnsTextBox).Text) = 0) Then
+           (fncCheck_CLng(txt客層.Text) = 0) Then
             lbl客層NM.Text = ""
         End If
         lbl客層NM.Refresh()
     End Sub
     Private Sub txtTanto_Validated(sender As Object, e As EventArgs) Handles txtTanto.Validated
         Me.lblTantoNM.Text = fncGetNM_MyTable(modYA0501MF_Get.gdtbTANTO,
-                             fncCheck_CInt(CType(txtTanto, NnsTextBox.NnsTextBox).Text))
+                             fncCheck_CInt(txtTanto.Text))
         lblTantoNM.Refresh()
     End Sub
 
@@ -640,14 +633,14 @@ Partial Public Class frmYA0501
         End If
 
         '   店舗番号数値チェック
-        If fncGetNM_MyTable(modYA0501MF_Get.gdtbTENPO, CInt(CType(txtTenpo, NnsTextBox.NnsTextBox).Text)) = "未登録" Then
+        If fncGetNM_MyTable(modYA0501MF_Get.gdtbTENPO, CInt(txtTenpo.Text)) = "未登録" Then
             strMSg = "店舗番号の登録がありません"
             i = 3
         End If
 
         '   得意先コードチェック(存在しなければエラー)
 
-        lng得意先CD = CLng(CType(txt顧客, NnsTextBox.NnsTextBox).Text)
+        lng得意先CD = CLng(txt顧客.Text)
         gobjKmf.mintKaisya = gintIni会社
         ' Each master check runs only while no earlier error is set, so the first failing field in
         ' the order store, customer, segment, staff gets focus. Codes of zero pass without a
@@ -659,7 +652,7 @@ Partial Public Class frmYA0501
         End If
 
         '   客層
-        lng得意先CD = CLng(CType(txt客層, NnsTextBox.NnsTextBox).Text)
+        lng得意先CD = CLng(txt客層.Text)
         If strMSg = "" AndAlso 0 < lng得意先CD AndAlso
            fncGetNM_MyTable(modYA0501MF_Get.gdtbKYAKUSOU, lng得意先CD) = "未登録" Then
 
@@ -667,9 +660,9 @@ Partial Public Class frmYA0501
             i = 5
         End If
 
-        lng得意先CD = fncCheck_CLng(CType(txtTanto, NnsTextBox.NnsTextBox).Text)
+        lng得意先CD = fncCheck_CLng(txtTanto.Text)
         If strMSg = "" AndAlso lng得意先CD > 0 AndAlso
-           fncGetNM_MyTable(modYA0501MF_Get.gdtbTANTO, CInt(CType(txtTanto, NnsTextBox.NnsTextBox).Text)) = "未登録" Then
+           fncGetNM_MyTable(modYA0501MF_Get.gdtbTANTO, CInt(txtTanto.Text)) = "未登録" Then
 
             strMSg = "担当者番号の登録がありません"
             i = 6

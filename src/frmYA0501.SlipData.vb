@@ -57,7 +57,6 @@ Partial Public Class frmYA0501
 #Region " Gridに取得データを表示する "
     Private Sub subDisp_MrsGrid(ByVal udtkey As clsURTZ.ClsURTZ.Data_Key, ByVal intReadMax As Integer)
         Dim blnFind As Boolean
-        Dim strNEBK_Day As String = ""
         Dim intRow As Integer
         Dim intMrsRow As Integer
         Dim decUKEI As Decimal
@@ -211,8 +210,6 @@ Partial Public Class frmYA0501
     Private Sub sub表示HeddaKey(ByVal udtKey As clsURTZ.ClsURTZ.Data_Key, _
                                 ByVal udtT As clsURTZ.ClsURTZ.Data_T)
 
-        Dim strNM As String = ""
-        Dim strCOLOR As String = ""
         Dim blnFind As Boolean = True
         Const Const_Format_Key_yMd = "0000/00/00"
 
@@ -340,21 +337,12 @@ Partial Public Class frmYA0501
         Dim intErrCode As Integer
         Dim intRow As Integer
         Dim lstBARA As New List(Of clsURTZ.ClsURTZ.Data_M)
-        Dim lstSYAGAKU As New List(Of clsURTZ.ClsURTZ.Data_T)
         Dim lngCOL_LEN As Integer
-        Dim strCol_Lime As String
-        Dim decKIN_SYOKEI As Decimal
-        Dim decKIN_SYOKEI2 As Decimal
-        Dim decKOSUKEI As Decimal
 
         intErrCode = 0
         intNowRow = 0
         lngCOL_LEN = 10
 
-        decKIN_SYOKEI = fncCheck_CInt(txt小計値引.Text)
-        decKIN_SYOKEI2 = fncCheck_CInt(lblTURkei.Text)
-        decKOSUKEI = 0
-        Dim decURKres As Decimal = 0
         With gobjURTZ
             '##### 日計データーキー項目設定 #####
             .mudtKey.intS_DATE = fncCheck_CInt(txtDDate.Text)    '日付
@@ -399,12 +387,10 @@ Partial Public Class frmYA0501
                     End If
                 End If
                 'カラー
-                strCol_Lime = gudtMeisai(intNowRow).strCOLONAME
                 ' Colour and size names are cut to 10 bytes, not 10 characters, before saving.
-                gudtMeisai(intNowRow).strCOLONAME = fncTrimByteSize(strCol_Lime, lngCOL_LEN)
+                gudtMeisai(intNowRow).strCOLONAME = fncTrimByteSize(gudtMeisai(intNowRow).strCOLONAME, lngCOL_LEN)
                 'サイズ
-                strCol_Lime = gudtMeisai(intNowRow).strSIZENAME
-                gudtMeisai(intNowRow).strSIZENAME = fncTrimByteSize(strCol_Lime, lngCOL_LEN)
+                gudtMeisai(intNowRow).strSIZENAME = fncTrimByteSize(gudtMeisai(intNowRow).strSIZENAME, lngCOL_LEN)
             Next
 
             ReSetURKEI(gudtGoukei(1))
@@ -434,11 +420,9 @@ Partial Public Class frmYA0501
 
         Dim i As Integer                                               'LOOP 用
         Dim intCnt As Integer
-        Dim intErrCode As Integer
 
         Dim udtSET_Data As clsURTZ.ClsURTZ.Data_M                 '売上Data構造体
         udtSET_Data = New clsURTZ.ClsURTZ.Data_M
-        intErrCode = 0
         i = 0
 
         'セットマスタ読込

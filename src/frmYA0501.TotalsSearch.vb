@@ -56,7 +56,6 @@ Partial Public Class frmYA0501
         Dim dec課税額 As Decimal = 0
         Dim dec外税額 As Decimal = 0
         Dim dec内税額 As Decimal = 0
-        Dim dec税抜額 As Decimal = 0
         Dim dec消費税 As Decimal = 0
         Dim dec釣銭区分 As Decimal = 0
 
@@ -266,7 +265,6 @@ Partial Public Class frmYA0501
         Dim dec外税額 As Decimal
         Dim dec税抜額 As Decimal
         Dim decAmount As Decimal
-        Dim decZeinuki As Decimal
         Dim decTax As Decimal
         Dim intLOOP1 As Integer
         Dim intLOOP2 As Integer
@@ -282,8 +280,6 @@ Partial Public Class frmYA0501
         dec税抜額 = udtGoukei.DecDATA10
         decAmount = 0
         Dim positiveCount As Integer = 0
-
-        Dim lngAbs As Long
 
         If dec課税額 <> 0 Then
             ' Lines start at index 1, so slot 0 stands for no row. A -1 marks a slot that the
@@ -398,7 +394,6 @@ Partial Public Class frmYA0501
 
     Private Function fncGet_1伝票() As Boolean
         Dim strMsg As String = ""
-        Dim lngRC As Boolean = False
         Dim lngCount As Integer = fncGetDenpCount()
 
         ' A negative count is a check error and zero means no slip. Any positive count goes on to
@@ -417,16 +412,11 @@ Partial Public Class frmYA0501
             Return False
         End If
 
-        lngRC = gobjURTZ.FncURTZ_DATA_Get()
-
-        Return lngRC
+        Return gobjURTZ.FncURTZ_DATA_Get()
 
     End Function
 
     Private Sub sub表示_1伝票()
-        Dim strMsg As String = ""
-        Dim dec消費税 As Decimal
-
         '総計を取得する
         gintReadMax = gobjURTZ.mintM_Raed_Max
         ' Five spare slots beyond the read count. The ReDim must come before CopyTo, which needs
