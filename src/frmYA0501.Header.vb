@@ -525,7 +525,7 @@ Partial Public Class frmYA0501
     Private Function fncGetNM(ByVal bln未登録_許可 As Boolean, ByVal sender As Object, ByRef strNM As String, ByVal dtb As DataTable) As Integer
         Dim obj As NnsTextBox.NnsTextBox = CType(sender, NnsTextBox.NnsTextBox)
         Dim obj1
-        Dim w_CD As String = ""
+        Dim w_NM As String = ""
         fncGetNM = 0
 
         ' Set at entry so that any early exit leaves the error state on.
@@ -546,10 +546,10 @@ Partial Public Class frmYA0501
 
         obj1 = obj.Text
 
-        w_CD = fncGetNM_MyTable(dtb, obj1)
+        w_NM = fncGetNM_MyTable(dtb, obj1)
         ' When unregistered codes are not allowed, the text is selected and focus stays, so the
         ' user can retype at once.
-        If w_CD = "未登録" Then
+        If w_NM = "未登録" Then
 
             fncGetNM = -1
             If bln未登録_許可 Then
@@ -565,7 +565,7 @@ Partial Public Class frmYA0501
         Else
             obj.Text = obj1.ToString
             mblnERR_On = False
-            strNM = w_CD
+            strNM = w_NM
             fncGetNM = 1
         End If
         ' The cancel flag lasts for one check only and is cleared on every path.

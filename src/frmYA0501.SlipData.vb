@@ -59,7 +59,7 @@ Partial Public Class frmYA0501
         Dim blnFind As Boolean
         Dim intRow As Integer
         Dim intMrsRow As Integer
-        Dim decUKEI As Decimal
+        Dim decWAR As Decimal
 
         '最大値設定
         Me.mrsMEISAI.MaxMRows = intReadMax + 1
@@ -151,7 +151,7 @@ Partial Public Class frmYA0501
             Dim uriageKin As Decimal
             Dim uriageKin2 As Decimal
             Dim nebiki2 As Decimal
-            Dim ritu2 As Decimal
+            Dim uriageKeiKin2 As Decimal
             Dim uriageKeiKin As Decimal
 
             '現金金額の条件分岐
@@ -160,32 +160,32 @@ Partial Public Class frmYA0501
                 uriageKin = gudtMeisai(intRow).decUKINS
                 uriageKin2 = gudtMeisai(intRow).decURKINS
                 nebiki2 = gudtMeisai(intRow).decNEBKS
-                ritu2 = gudtMeisai(intRow).decURKES
+                uriageKeiKin2 = gudtMeisai(intRow).decURKES
                 uriageKeiKin = gudtMeisai(intRow).decUKEIS
                 '税抜きの場合
             Else
                 uriageKin = gudtMeisai(intRow).decUKIN
                 uriageKin2 = gudtMeisai(intRow).decURKIN
                 nebiki2 = gudtMeisai(intRow).decNEBK
-                ritu2 = gudtMeisai(intRow).decURKEN
+                uriageKeiKin2 = gudtMeisai(intRow).decURKEN
                 uriageKeiKin = gudtMeisai(intRow).decUKEI
             End If
 
             ' A zero line total shows a rate of 100 instead of computing one.
             If uriageKeiKin = 0 Then
-                decUKEI = 100
+                decWAR = 100
             Else
                 ' Rounds the discount rate up once its fraction reaches 0.1, and the caller keeps
                 ' only the integer part. Example: discount 155 on a total of 1000 gives 15.5 + 0.9
                 ' = 16.4, shown as 16; discount 150 gives 15.9, shown as 15.
-                decUKEI = nebiki2 * 100 / uriageKeiKin + 0.9D
+                decWAR = nebiki2 * 100 / uriageKeiKin + 0.9D
             End If
 
-            Me.mrsMEISAI(intMrsRow, "WARIBIKI").Value = Int(decUKEI)
+            Me.mrsMEISAI(intMrsRow, "WARIBIKI").Value = Int(decWAR)
             Me.mrsMEISAI(intMrsRow, "HKIN").Value = uriageKin
             Me.mrsMEISAI(intMrsRow, "URKIN").Value = uriageKin2
             Me.mrsMEISAI(intMrsRow, "NEBIKI").Value = nebiki2
-            Me.mrsMEISAI(intMrsRow, "URKEI").Value = ritu2
+            Me.mrsMEISAI(intMrsRow, "URKEI").Value = uriageKeiKin2
 
             ' When the product or department has a nonzero NKUBN1, the rate and sale amount cells
             ' are locked.
@@ -197,7 +197,7 @@ Partial Public Class frmYA0501
                 Me.mrsMEISAI(intMrsRow, "URKIN").Enabled = True
             End If
             ' Records the rate first shown for the row, indexed from 1.
-            gdec割引率Old(intMrsRow + 1) = Int(decUKEI)
+            gdec割引率Old(intMrsRow + 1) = Int(decWAR)
         Next
 
         '最終行設定
@@ -259,7 +259,7 @@ Partial Public Class frmYA0501
     Private Sub subTotal_Mrs()
         Dim intKOSU As Decimal '点数
         Dim intUkeTax As Decimal    '売上計（請求分）      :
-        Dim intTax As Decimal    '売上税（請求分）      :
+        Dim intNEBK_Tax As Decimal    '売上税（請求分）      :
         Dim intHikTax As Decimal    '売上計（請求分）      :
         Dim intURKEI As Decimal    '売上計（請求分）      :
         Dim intNEBK As Decimal
@@ -274,7 +274,7 @@ Partial Public Class frmYA0501
         '#Region " 変数初期化 "
         intKOSU = 0     '点数
         intUkeTax = 0    '売上計（請求分）      :
-        intTax = 0    '売上計（請求分）      :
+        intNEBK_Tax = 0    '売上計（請求分）      :
         intHikTax = 0 '売上計（請求分）      :
         intURKIN = 0            '　    :
         intNEBK = 0
@@ -300,7 +300,7 @@ Partial Public Class frmYA0501
                             intNEBK = intNEBK + .decNEBK
                         Case 1
                             intUkeTax = intUkeTax + .decURKES
-                            intTax = intTax + .decNEBKS
+                            intNEBK_Tax = intNEBK_Tax + .decNEBKS
                         Case 2
                             intHikTax = intHikTax + .decURKES
                             intNEBK_Eco = intNEBK_Eco + .decNEBKS
@@ -313,7 +313,7 @@ Partial Public Class frmYA0501
         ' The outside tax is the tax-included amount minus the base, rounded per gint端数処理.
         intSotoTax = fncGet税込額(intURKIN, gint端数処理, 0) - intURKIN
         intURKEI = intURKIN + intUkeTax + intHikTax
-        intNEBKS = intNEBK + intTax + intNEBK_Eco
+        intNEBKS = intNEBK + intNEBK_Tax + intNEBK_Eco
 
         '#Region " 画面に表示する "
         ' '点数

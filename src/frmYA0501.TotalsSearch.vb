@@ -57,7 +57,7 @@ Partial Public Class frmYA0501
         Dim dec外税額 As Decimal = 0
         Dim dec内税額 As Decimal = 0
         Dim dec消費税 As Decimal = 0
-        Dim dec釣銭区分 As Decimal = 0
+        Dim dec非課税額 As Decimal = 0
 
         'Excel出力条件の卸区分
         Dim dec卸区分 As Decimal = 0
@@ -87,7 +87,7 @@ Partial Public Class frmYA0501
                         dec消費税 += gudtMeisai(intLOOP1 + 1).decURKES - gudtMeisai(intLOOP1 + 1).decURKEN
                     Case 2
                         '非課税
-                        dec釣銭区分 += gudtMeisai(intLOOP1 + 1).decURKES
+                        dec非課税額 += gudtMeisai(intLOOP1 + 1).decURKES
                 End Select
             End If
 
@@ -128,7 +128,7 @@ Partial Public Class frmYA0501
 
             .DecDATA7 = dec外税額
             .DecDATA8 = dec内税額
-            .DecDATA9 = dec釣銭区分
+            .DecDATA9 = dec非課税額
             .DecDATA10 = dec課税額
             .DecDATA11 = dec消費税
             .DecDATA12 = 0
@@ -260,10 +260,10 @@ Partial Public Class frmYA0501
 
     '金額再計算
     Private Sub ReSetURKEI(ByVal udtGoukei As clsURTZ.ClsURTZ.Data_T)
-        Dim dec課税額 As Decimal
         Dim dec内税額 As Decimal
+        Dim dec消費税 As Decimal
         Dim dec外税額 As Decimal
-        Dim dec税抜額 As Decimal
+        Dim dec課税額 As Decimal
         Dim decAmount As Decimal
         Dim decTax As Decimal
         Dim intLOOP1 As Integer
@@ -274,14 +274,14 @@ Partial Public Class frmYA0501
         ' Reads the total record as subAdd売上合計_区分0 stores it: DecDATA8 is the internal-tax rows'
         ' tax-inclusive sum and DecDATA11 their tax. DecDATA7 is the external-tax rows' net sum
         ' and DecDATA10 the tax on it.
-        dec課税額 = udtGoukei.DecDATA8
-        dec内税額 = udtGoukei.DecDATA11
+        dec内税額 = udtGoukei.DecDATA8
+        dec消費税 = udtGoukei.DecDATA11
         dec外税額 = udtGoukei.DecDATA7
-        dec税抜額 = udtGoukei.DecDATA10
+        dec課税額 = udtGoukei.DecDATA10
         decAmount = 0
-        Dim positiveCount As Integer = 0
+        Dim int税差額 As Integer = 0
 
-        If dec課税額 <> 0 Then
+        If dec内税額 <> 0 Then
             ' Lines start at index 1, so slot 0 stands for no row. A -1 marks a slot that the
             ' correction loop skips.
             intTaxArray(0) = -1
@@ -292,7 +292,7 @@ Partial Public Class frmYA0501
                     ' Spreads the slip's internal tax over the undeleted internal-tax rows in
                     ' proportion to each row's tax-inclusive amount. E.g. three rows of 100 with
                     ' tax 10 give 3 each (100*10/300, rounded).
-                    decTax = Math.Round((gudtMeisai(intLOOP2).decURKES * dec内税額) / dec課税額, MidpointRounding.AwayFromZero)
+                    decTax = Math.Round((gudtMeisai(intLOOP2).decURKES * dec消費税) / dec内税額, MidpointRounding.AwayFromZero)
                     gudtMeisai(intLOOP2).decURKEN = gudtMeisai(intLOOP2).decURKES - decTax
 
                     If gudtMeisai(intLOOP2).decKOSU <> 0 Then
@@ -310,26 +310,26 @@ Partial Public Class frmYA0501
             Array.Sort(decTaxArray, intTaxArray)
 
             ' 按分額と消費税差額を補正
-            positiveCount = dec内税額 - decAmount
+            int税差額 = dec消費税 - decAmount
             ' Rounding leaves a remainder (10 - 9 = 1 in the example above). It is moved one unit
             ' at a time onto the rows, largest amount first after the sort, until the row shares
             ' add up exactly to the slip's internal tax.
-            Do While positiveCount <> 0
+            Do While int税差額 <> 0
                 For intLOOP1 = intTaxArray.Length - 1 To 0 Step -1
-                    If positiveCount = 0 Then
+                    If int税差額 = 0 Then
                         Exit For
                     End If
                     intLOOP2 = intTaxArray(intLOOP1)
                     If intLOOP2 >= 0 Then
                         If gudtMeisai(intLOOP2).intTAXKUBN = 1 _
                             And gudtMeisai(intLOOP2).intchkDelete = 0 Then
-                            If positiveCount > 0 Then
+                            If int税差額 > 0 Then
                                 ' Lowering the net amount by one raises that row's tax by one.
                                 gudtMeisai(intLOOP2).decURKEN -= 1
-                                positiveCount -= 1
+                                int税差額 -= 1
                             Else
                                 gudtMeisai(intLOOP2).decURKEN += 1
-                                positiveCount += 1
+                                int税差額 += 1
                             End If
                             If gudtMeisai(intLOOP2).decKOSU <> 0 Then gudtMeisai(intLOOP2).decURKIN = gudtMeisai(intLOOP2).decURKEN / gudtMeisai(intLOOP2).decKOSU
                         End If
@@ -349,7 +349,7 @@ Partial Public Class frmYA0501
                     And gudtMeisai(intLOOP2).intchkDelete = 0 Then
                     ' The external tax is spread the same way, in proportion to each row's net
                     ' amount, with the remainder settled on the tax-inclusive amounts below.
-                    decTax = Math.Round((gudtMeisai(intLOOP2).decURKEN * dec税抜額) / dec外税額, MidpointRounding.AwayFromZero)
+                    decTax = Math.Round((gudtMeisai(intLOOP2).decURKEN * dec課税額) / dec外税額, MidpointRounding.AwayFromZero)
                     gudtMeisai(intLOOP2).decURKES = gudtMeisai(intLOOP2).decURKEN + decTax
 
                     If gudtMeisai(intLOOP2).decKOSU <> 0 Then
@@ -367,22 +367,22 @@ Partial Public Class frmYA0501
             Array.Sort(decTaxArray, intTaxArray)
 
             ' 按分額と消費税差額を補正
-            positiveCount = dec税抜額 - decAmount
-            Do While positiveCount <> 0
+            int税差額 = dec課税額 - decAmount
+            Do While int税差額 <> 0
                 For intLOOP1 = intTaxArray.Length - 1 To 0 Step -1
-                    If positiveCount = 0 Then
+                    If int税差額 = 0 Then
                         Exit For
                     End If
                     intLOOP2 = intTaxArray(intLOOP1)
                     If intLOOP2 >= 0 Then
                         If gudtMeisai(intLOOP2).intTAXKUBN = 0 _
                             And gudtMeisai(intLOOP2).intchkDelete = 0 Then
-                            If positiveCount > 0 Then
+                            If int税差額 > 0 Then
                                 gudtMeisai(intLOOP2).decURKES += 1
-                                positiveCount -= 1
+                                int税差額 -= 1
                             Else
                                 gudtMeisai(intLOOP2).decURKES -= 1
-                                positiveCount += 1
+                                int税差額 += 1
                             End If
                             If gudtMeisai(intLOOP2).decKOSU <> 0 Then gudtMeisai(intLOOP2).decURKINS = gudtMeisai(intLOOP2).decURKES / gudtMeisai(intLOOP2).decKOSU
                         End If
